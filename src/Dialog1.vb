@@ -1,0 +1,11 @@
+''' <summary>
+''' Tells the user that no licence was found; the program closes after OK.
+''' </summary>
+Public Class Dialog1
+
+    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
+End Class

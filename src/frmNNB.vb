@@ -349,7 +349,7 @@ Public Class frmNNB
         ' A non-empty cell D in the first row selects the four-column layout: code, stock code in
         ' B (or C when B is empty), then qty in D. Otherwise the sheet has three columns: code,
         ' stock code, qty.
-        If isOK(dt.Rows.Item(0).Item(3)) Then Has_Desc = True Else Has_Desc = False
+        If dt.Columns.Count > 3 AndAlso isOK(dt.Rows.Item(0).Item(3)) Then Has_Desc = True Else Has_Desc = False
 
         For i As Integer = 1 To dt.Rows.Count - 1
           row_con = dt.Rows(i)

@@ -52,6 +52,8 @@ Friend Module Ui
     End Sub
 
     Private Sub Answer(sender As Object, e As EventArgs)
+        ' A file dialog's form is shown again for the next dialog, so it counts as new once hidden.
+        seen.RemoveAll(Function(f) Not f.Visible)
         Dim forms As List(Of Form) = Application.OpenForms.Cast(Of Form).Reverse.ToList
         For Each f As Form In forms
             If f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f) Then

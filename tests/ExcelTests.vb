@@ -1,0 +1,129 @@
+Imports NPOI.SS.UserModel
+
+Public Class ExcelTests
+    ' Writes a workbook (.xls) with the given sheets; Nothing leaves a cell empty.
+    Private Function Workbook(name As String, ParamArray sheets() As KeyValuePair(Of String, Object()())) As String
+        Dim wb As IWorkbook = New NPOI.HSSF.UserModel.HSSFWorkbook
+        For Each sheet As KeyValuePair(Of String, Object()()) In sheets
+            Dim sh As ISheet = wb.CreateSheet(sheet.Key)
+            For r As Integer = 0 To sheet.Value.Length - 1
+                Dim row As IRow = sh.CreateRow(r)
+                For c As Integer = 0 To sheet.Value(r).Length - 1
+                    Dim v As Object = sheet.Value(r)(c)
+                    If TypeOf v Is String Then row.CreateCell(c).SetCellValue(CStr(v))
+                    If TypeOf v Is Double Then row.CreateCell(c).SetCellValue(CDbl(v))
+                Next
+            Next
+        Next
+        Dim file As String = TempFile(name)
+        Using fs As FileStream = IO.File.Create(file)
+            wb.Write(fs)
+        End Using
+        Return file
+    End Function
+
+    Private Function Sheet(name As String, ParamArray rows()() As Object) As KeyValuePair(Of String, Object()())
+        Return New KeyValuePair(Of String, Object()())(name, rows)
+    End Function
+
+    Private Function Codes(dt As DataTable) As String
+        Return String.Join(" ", dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+    End Function
+
+    <Fact>
+    Public Sub ImportStockSkipsHeaderStopsAtEmptyCodeAndHonoursOptions()
+        Dim file As String = Workbook("stock.xls", Sheet("Stock",
+            {"Code", "Units", "Price", "Description"},
+            {"B1", "each", 2.5, " New bolt "},
+            {"N1", "box", 0.25, "Nut"},
+            {Nothing, "each", 1.0, "no code"},
+            {"X9", "each", 1.0, "after the gap"}))
+        Ui.Run(Sub()
+                   Dim f As frmNNB = Licensed.Main()
+                   ClearDB()
+                   dt_stock.Rows.Add("B1", "each", 1.5, "Bolt")
+                   dt_stock.Rows.Add("W1", "each", 0.1, "Washer")
+                   f.chkSt1.Checked = False
+                   f.radSt2.Checked = True
+                   Ui.Reply(Pick(file), Button(DialogResult.OK))
+                   f.btnImpStock.PerformClick()
+                   Assert.Equal("2 stock records loaded", Shown.Last)
+                   Assert.Equal("W1|each|0.1|Washer B1|each|2.5|New bolt N1|box|0.25|Nut", Codes(dt_stock))
+
+                   dt_stock.Rows(1)("desc") = "Kept"
+                   f.radSt3.Checked = True
+                   Ui.Reply(Pick(file), Button(DialogResult.OK))
+                   f.btnImpStock.PerformClick()
+                   Assert.Equal("0 stock records loaded", Shown.Last)
+                   Assert.Equal("Kept", dt_stock.Rows(1)("desc"))
+
+                   f.chkSt1.Checked = True
+                   Ui.Reply(Pick(file), Button(DialogResult.OK))
+                   f.btnImpStock.PerformClick()
+                   Assert.Equal("B1|each|2.5|New bolt N1|box|0.25|Nut", Codes(dt_stock))
+                   f.chkSt1.Checked = False
+                   f.radSt2.Checked = True
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ImportConstructionReadsBothLayoutsAndDescriptions()
+        Dim descriptions As KeyValuePair(Of String, Object()()) = Sheet("Construction Descriptions",
+            {"code", "desc", "remark"}, {"M1", "Model one", "r1"}, {"M2", "Model two", Nothing})
+        Dim four As String = Workbook("constr4.xls", Sheet("Construction Items",
+            {"code", "stock code", "alternative", "qty"}, {"M1", "B1", Nothing, 2.0}, {"M1", Nothing, "N1", 3.0}), descriptions)
+        Dim three As String = Workbook("constr3.xls", Sheet("Construction Items",
+            {"code", "stock code", "qty"}, {"M2", "B1", 5.0}), descriptions)
+        Ui.Run(Sub()
+                   Dim f As frmNNB = Licensed.Main()
+                   ClearDB()
+                   f.chkCo.Checked = True
+                   Ui.Reply(Pick(four), Button(DialogResult.OK))
+                   f.btnImpConstr.PerformClick()
+                   Assert.Equal("2 contruction items loaded", Shown.Last)
+                   Assert.Equal("M1|B1|2 M1|N1|3", Codes(dt_constr))
+                   Assert.Equal("M1|Model one|r1 M2|Model two|", Codes(dt_constrdesc))
+
+                   Ui.Reply(Pick(three), Button(DialogResult.OK))
+                   f.btnImpConstr.PerformClick()
+                   Assert.Equal("M2|B1|5", Codes(dt_constr))
+                   f.chkCo.Checked = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportExpandsModelsIntoStockCodesWithCosts()
+        Dim project As String = TempFile("export.xml")
+        IO.File.WriteAllText(project, "<nnb_project title=""P1"" saved="""" remark=""""><items>" &
+            "<item><code>B1</code><qty>2</qty></item><item><code>M1</code><qty>3</qty></item>" &
+            "<item><code>ZZ</code><qty>1</qty></item><item><code>B1</code><qty>1</qty></item></items></nnb_project>")
+        Dim xls As String = TempFile("export.xls")
+        Ui.Run(Sub()
+                   Licensed.Main()
+                   ClearDB()
+                   dt_stock.Rows.Add("B1", "each", 1.5, "Bolt")
+                   dt_stock.Rows.Add("N1", "box", 0.25, "Nut")
+                   dt_constr.Rows.Add("M1", "B1", 2)
+                   dt_constr.Rows.Add("M1", "N1", 1)
+                   dt_constrdesc.Rows.Add("M1", "Model one", "")
+                   Dim p As New frmProj
+                   p.Show()
+                   Ui.Reply(Button(DialogResult.OK))
+                   p.OpenXML(project)
+                   Ui.Reply(Pick(xls), Button(DialogResult.OK))
+                   p.mnuExport.PerformClick()
+                   Assert.Equal("Saved to " & xls, Shown.Last)
+                   p.Close()
+               End Sub)
+        Dim wb As IWorkbook
+        Using fs As FileStream = IO.File.OpenRead(xls)
+            wb = WorkbookFactory.Create(fs)
+        End Using
+        Dim rows = Function(name As String) Enumerable.Range(0, wb.GetSheet(name).LastRowNum + 1).
+            Select(Function(r) String.Join("|", wb.GetSheet(name).GetRow(r).Cells.Select(Function(c) c.ToString)))
+        Assert.Equal({"Code|Quantity|Units|Unit price|Description", "Project: P1"}, rows("StockCodes").Take(2))
+        Assert.Equal({"", "B1|9|each|1.5|Bolt", "N1|3|box|0.25|Nut", "", "", "Total Cost|14.25"}, rows("StockCodes").Skip(3))
+        Assert.Equal({"Code|Quantity|Description", "B1|3|Bolt", "M1|3|Model one"}, rows("Components"))
+        Assert.Equal({"Code|Quantity", "ZZ|1"}, rows("Invalid Codes"))
+    End Sub
+End Class

@@ -70,9 +70,9 @@ Public Class MruList
         Next menu_item
 
         If m_ApplicationName = "Projects" Then
-            ' The Projects menu keeps only its first three fixed items. Anything added after them
-            ' is removed before the list is rebuilt.
-            While m_FileMenu.MenuItems.Count > 3
+            ' The Projects menu keeps its four fixed items (Open, Save, Import Profile, Close).
+            ' Anything added after them is removed before the list is rebuilt.
+            While m_FileMenu.MenuItems.Count > 4
                 m_FileMenu.MenuItems.Remove(m_FileMenu.MenuItems.Item(m_FileMenu.MenuItems.Count - 1))
             End While
         End If

@@ -275,11 +275,13 @@ Public Class frmConstr
                 ' delete its construction entry from the constr table and all its related lines too...
                 Dim currcode As String = dgConstr(0, dgConstr.CurrentCell.RowIndex).Value
                 ' This removes the model's stock lines from dt_constr. The model row itself is
-                ' removed from dt_constrdesc through the grid's DataView.
+                ' removed from dt_constrdesc through the grid's DataView. dt_st is emptied too, or
+                ' saving the lines of the model being left (RowLeave, closing) would put them back.
                 Dim dr As DataRow() = dt_constr.Select("code='" & currcode & "'")
                 For Each r In dr
                     r.Delete()
                 Next
+                dt_st.Clear()
             Case Else
                 e.Cancel = True
         End Select

@@ -430,6 +430,9 @@ Public Class frmNNB
   Private Sub btnEditConstr_Click(sender As Object, e As EventArgs) Handles btnEditConstr.Click
     Dim Frm As New frmConstr
     Frm.ShowDialog()
+    ' A dialog is only hidden by closing. Disposed, its grids stop following the tables, or an
+    ' import would make them save the lines of the model last chosen over the new ones.
+    Frm.Dispose()
   End Sub
 
   Private Sub btnNewProj_Click(sender As Object, e As EventArgs) Handles btnNewProj.Click

@@ -366,6 +366,7 @@ Public Class frmProj
                 FileName = .FileName
             End With
 
+            dt_stck.Rows.Clear()
             dt_stck_invalid.Rows.Clear()
 
             If FileName <> "" Then
@@ -405,7 +406,7 @@ Public Class frmProj
 
                 Dim dr As DataRow
                 ' Each project line is expanded into stock rows in dt_stck; codes found nowhere go
-                ' to dt_stck_invalid, which is cleared above.
+                ' to dt_stck_invalid. Both are cleared above.
                 For Each dr In dt_proj.Rows
                     GetStockCodes(dr("code"), dr("qty"))
                 Next

@@ -91,39 +91,44 @@ Public Class ExcelTests
                End Sub)
     End Sub
 
+    ' The rows of a workbook's sheet, cells joined by |.
+    Private Function Rows(file As String, name As String) As String()
+        Dim wb As IWorkbook
+        Using fs As FileStream = IO.File.OpenRead(file)
+            wb = WorkbookFactory.Create(fs)
+        End Using
+        Dim sh As ISheet = wb.GetSheet(name)
+        Return Enumerable.Range(0, sh.LastRowNum + 1).Select(Function(r) String.Join("|", sh.GetRow(r).Cells.Select(Function(c) c.ToString))).ToArray
+    End Function
+
     <Fact>
-    Public Sub ExportExpandsModelsIntoStockCodesWithCosts()
+    Public Sub ExportExpandsModelsIntoStockCodesWithCostsTheSameEachTime()
         Dim project As String = TempFile("export.xml")
         IO.File.WriteAllText(project, "<nnb_project title=""P1"" saved="""" remark=""""><items>" &
             "<item><code>B1</code><qty>2</qty></item><item><code>M1</code><qty>3</qty></item>" &
             "<item><code>ZZ</code><qty>1</qty></item><item><code>B1</code><qty>1</qty></item></items></nnb_project>")
-        Dim xls As String = TempFile("export.xls")
+        Dim first As String = TempFile("export1.xls"), second As String = TempFile("export2.xls")
         Ui.Run(Sub()
-                   Licensed.Main()
+                   Dim f As frmNNB = Licensed.Main()
                    ClearDB()
                    dt_stock.Rows.Add("B1", "each", 1.5, "Bolt")
                    dt_stock.Rows.Add("N1", "box", 0.25, "Nut")
                    dt_constr.Rows.Add("M1", "B1", 2)
                    dt_constr.Rows.Add("M1", "N1", 1)
                    dt_constrdesc.Rows.Add("M1", "Model one", "")
-                   Dim p As New frmProj
-                   p.Show()
-                   Ui.Reply(Button(DialogResult.OK))
+                   f.btnNewProj.PerformClick()
+                   Dim p As frmProj = Global.NutsnBolts.My.MyProject.Forms.frmProj
+                   Ui.Reply(Button(DialogResult.OK), Pick(first), Button(DialogResult.OK), Pick(second), Button(DialogResult.OK))
                    p.OpenXML(project)
-                   Ui.Reply(Pick(xls), Button(DialogResult.OK))
                    p.mnuExport.PerformClick()
-                   Assert.Equal("Saved to " & xls, Shown.Last)
+                   p.mnuExport.PerformClick()
+                   Assert.Equal("Saved to " & second, Shown.Last)
                    p.Close()
                End Sub)
-        Dim wb As IWorkbook
-        Using fs As FileStream = IO.File.OpenRead(xls)
-            wb = WorkbookFactory.Create(fs)
-        End Using
-        Dim rows = Function(name As String) Enumerable.Range(0, wb.GetSheet(name).LastRowNum + 1).
-            Select(Function(r) String.Join("|", wb.GetSheet(name).GetRow(r).Cells.Select(Function(c) c.ToString)))
-        Assert.Equal({"Code|Quantity|Units|Unit price|Description", "Project: P1"}, rows("StockCodes").Take(2))
-        Assert.Equal({"", "B1|9|each|1.5|Bolt", "N1|3|box|0.25|Nut", "", "", "Total Cost|14.25"}, rows("StockCodes").Skip(3))
-        Assert.Equal({"Code|Quantity|Description", "B1|3|Bolt", "M1|3|Model one"}, rows("Components"))
-        Assert.Equal({"Code|Quantity", "ZZ|1"}, rows("Invalid Codes"))
+        Assert.Equal({"Code|Quantity|Units|Unit price|Description", "Project: P1"}, Rows(first, "StockCodes").Take(2))
+        Assert.Equal({"", "B1|9|each|1.5|Bolt", "N1|3|box|0.25|Nut", "", "", "Total Cost|14.25"}, Rows(first, "StockCodes").Skip(3))
+        Assert.Equal({"Code|Quantity|Description", "B1|3|Bolt", "M1|3|Model one"}, Rows(first, "Components"))
+        Assert.Equal({"Code|Quantity", "ZZ|1"}, Rows(first, "Invalid Codes"))
+        Assert.Equal(Rows(first, "StockCodes").Skip(3), Rows(second, "StockCodes").Skip(3))
     End Sub
 End Class

@@ -12,6 +12,7 @@ Friend Module Ui
     Private host As Control
     Private ReadOnly replies As New Queue(Of Action(Of Form))
     Private ReadOnly seen As New List(Of Form)
+    Private failure As Exception
     ' The text of each message box and the title of each other modal form, in order.
     Friend ReadOnly Shown As New List(Of String)
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
@@ -23,7 +24,14 @@ Friend Module Ui
         replies.Clear()
         Dim result As IAsyncResult = host.BeginInvoke(action)
         If Not result.AsyncWaitHandle.WaitOne(120000) Then Throw New TimeoutException("The forms did not finish")
-        host.EndInvoke(result)
+        Try
+            host.EndInvoke(result)
+        Finally
+            ' A failed reply comes first: what follows it may fail only because of it.
+            Dim ex As Exception = failure
+            failure = Nothing
+            If ex IsNot Nothing Then Throw New Exception("A reply failed: " & ex.Message, ex)
+        End Try
     End Sub
 
     Private Sub Start()
@@ -52,20 +60,39 @@ Friend Module Ui
     End Sub
 
     Private Sub Answer(sender As Object, e As EventArgs)
-        ' A file dialog's form is shown again for the next dialog, so it counts as new once hidden.
-        seen.RemoveAll(Function(f) Not f.Visible)
         Dim forms As List(Of Form) = Application.OpenForms.Cast(Of Form).Reverse.ToList
         For Each f As Form In forms
             If f.Modal AndAlso f.Visible AndAlso Not seen.Contains(f) Then
                 seen.Add(f)
+                AddHandler f.VisibleChanged, AddressOf Hidden
                 Dim text As FieldInfo = f.GetType.GetField("msgbox_text", Flags)
                 Shown.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
                 Dim a As Action(Of Form) = If(replies.Count > 0, replies.Dequeue, Button(DialogResult.Cancel))
                 ' Run after this tick, so that a reply that opens another modal form is answered too.
-                host.BeginInvoke(a, f)
+                host.BeginInvoke(Sub()
+                                     Try
+                                         a(f)
+                                     Catch ex As Exception
+                                         failure = ex
+                                         f.Close()
+                                     End Try
+                                 End Sub)
                 Exit For
             End If
         Next
+    End Sub
+
+    ' Calls a control's protected On... method, as the control does when the user acts.
+    Friend Sub Raise(target As Object, method As String, ParamArray args() As Object)
+        target.GetType.GetMethod(method, Flags).Invoke(target, args)
+    End Sub
+
+    ' A file dialog's form is shown again for the next dialog, so it counts as new once hidden.
+    Private Sub Hidden(sender As Object, e As EventArgs)
+        Dim f As Form = sender
+        If f.Visible Then Return
+        seen.Remove(f)
+        RemoveHandler f.VisibleChanged, AddressOf Hidden
     End Sub
 
     ' A message box's button.

@@ -27,7 +27,7 @@ Public Class ExcelTests
     End Function
 
     Private Function Codes(dt As DataTable) As String
-        Return String.Join(" ", dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+        Return String.Join(" ", Lines(dt))
     End Function
 
     <Fact>

@@ -68,8 +68,7 @@ Public Class FormTests
                                 choose(1)
                                 Assert.Equal({"M1B17", "M1M21"}, dt_constr.Select("code='M1'", "stockcode").Select(Function(r) r(0) & r(1) & r(2)))
                                 ' Mono's grid does not redraw the lines after the table under it is refilled.
-                                Dim lines As DataTable = c.dgStock.DataSource
-                                Assert.Equal({"M2|B1|5|Bolt"}, lines.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+                                Assert.Equal({"M2|B1|5|Bolt"}, Lines(c.dgStock.DataSource))
 
                                 Ui.Reply(Sub(m As frmNewModel)
                                              m.txtCode.Text = "M3"

@@ -15,7 +15,7 @@ Public Class ProjectTests
                    Dim p As frmProj = Global.NutsnBolts.My.MyProject.Forms.frmProj
                    Dim g As DataGridView = p.Grid1
                    ' Mono's grid leaves out the last row added under it, so the rows are read from the table it shows.
-                   Dim rows = Function() CType(g.DataSource, DataTable).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray
+                   Dim rows = Function() Lines(g.DataSource)
 
                    Ui.Reply(Pick(profile))
                    p.mnuImportProfile.PerformClick()

@@ -2,7 +2,7 @@ Option Compare Text
 Imports System.ComponentModel ' EventArgs, etc.
 Imports System.Security.Permissions
 Public Class frmConstr
-    Dim currConstr As String
+    Dim currConstr As String = ""
     Dim dt_st As DataTable = New DataTable()
     Dim Loading As Boolean
     Dim dv As New DataView
@@ -78,9 +78,12 @@ Public Class frmConstr
         End Try
     End Sub
 
-    Private Sub dgConstr_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgConstr.CellClick
-        ' When the current cell is changed from the constructions codes side of the screen, we must populate and sort the stock codes side
+    Private Sub dgConstr_CellClick(sender As Object, e As EventArgs) Handles dgConstr.CellClick, dgConstr.CurrentCellChanged
+        ' When the current cell is changed from the constructions codes side of the screen (a click,
+        ' the arrow keys or a search), we must populate and sort the stock codes side
         Try
+            ' A search that leaves no model, or closing, leaves no current cell: the lines shown stay.
+            If dgConstr.CurrentCell Is Nothing Then Return
             dgStock.ReadOnly = True
             chkStLock.Checked = True
             chkStLock_CheckedChanged(Nothing, Nothing)
@@ -91,7 +94,7 @@ Public Class frmConstr
                 currConstr = dgConstr(0, i).Value
 
                 Dim dr As DataRow()
-                dr = dt_constr.Select("code='" & currConstr & "'", "stockcode")
+                dr = dt_constr.Select("code='" & currConstr.Replace("'", "''") & "'", "stockcode")
                 dt_st.Clear()
                 ' Go through the dt_constr Datatable and construct temp table (dt_st) that is bound to the datagridview
                 For Each dr1 In dr
@@ -102,7 +105,7 @@ Public Class frmConstr
                         newrow(j) = dr1(j)
                     Next
                     ' Assign the stock item's description from dt_stock:
-                    Dim stdr As DataRow() = dt_stock.Select("code='" & dr1(1) & "'")
+                    Dim stdr As DataRow() = dt_stock.Select("code='" & dr1(1).ToString.Replace("'", "''") & "'")
                     ' The stock table description takes priority. dt_constrdesc is the fallback,
                     ' so a line that names another model still shows a description. With neither,
                     ' desc stays empty.
@@ -111,7 +114,7 @@ Public Class frmConstr
                     Else
 
                         ' if no stock items reassign descriptions:
-                        Dim stdr1 As DataRow() = dt_constrdesc.Select("code='" & dr1(1) & "'")
+                        Dim stdr1 As DataRow() = dt_constrdesc.Select("code='" & dr1(1).ToString.Replace("'", "''") & "'")
                         If stdr1.Count > 0 Then
                             newrow(3) = stdr1(0)("desc")
                         End If
@@ -167,18 +170,27 @@ Public Class frmConstr
     End Sub
 
     Private Sub dgConstr_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles dgConstr.CellValidating
+        ' Only the code column renames; the others hold descriptions and remarks, which may be empty.
+        If e.ColumnIndex <> 0 Then Return
         ' get the previous code (before validating to a new one)
         Dim oldcode As String = dgConstr(e.ColumnIndex, e.RowIndex).Value
         Dim newcode As String = e.FormattedValue
         ' get all codes that match that in the constr table with the old code (should only be 1):
         Dim dr As DataRow()
-        dr = dt_constr.Select("code='" & oldcode & "'")
+        dr = dt_constr.Select("code='" & oldcode.Replace("'", "''") & "'")
         ' Renaming every matching dt_constr row keeps the model's stock lines attached to it after
         ' its code changes.
         For Each dr1 In dr
             ' update change of construction code in dt_constr table
             dr1("code") = newcode
         Next
+        ' The lines of the model shown are renamed too, or saving them would bring back the old code.
+        If oldcode = currConstr Then
+            currConstr = newcode
+            For Each r As DataRow In dt_st.Rows
+                r("code") = newcode
+            Next
+        End If
     End Sub
 
     Private Sub dgConstr_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles dgConstr.DataError
@@ -241,7 +253,7 @@ Public Class frmConstr
         'Saves the current construction stock item list to the main Constructions stock list table 
         Try
             ' First delete all the stock items associated with the current construction
-            Dim dr As DataRow() = dt_constr.Select("code='" & currConstr & "'")
+            Dim dr As DataRow() = dt_constr.Select("code='" & currConstr.Replace("'", "''") & "'")
             For Each r In dr
                 r.Delete()
             Next
@@ -273,15 +285,17 @@ Public Class frmConstr
             Case vbYes
                 ' also have to delete it from the construction table as well (the stock lines will get done automatically
                 ' delete its construction entry from the constr table and all its related lines too...
-                Dim currcode As String = dgConstr(0, dgConstr.CurrentCell.RowIndex).Value
+                ' The event comes once for each selected row, which need not be the current one.
+                Dim currcode As String = e.Row.Cells(0).Value
                 ' This removes the model's stock lines from dt_constr. The model row itself is
-                ' removed from dt_constrdesc through the grid's DataView. dt_st is emptied too, or
-                ' saving the lines of the model being left (RowLeave, closing) would put them back.
-                Dim dr As DataRow() = dt_constr.Select("code='" & currcode & "'")
+                ' removed from dt_constrdesc through the grid's DataView. When the model is the one
+                ' shown, dt_st is emptied too, or saving the lines of the model being left (RowLeave,
+                ' closing) would put them back.
+                Dim dr As DataRow() = dt_constr.Select("code='" & currcode.Replace("'", "''") & "'")
                 For Each r In dr
                     r.Delete()
                 Next
-                dt_st.Clear()
+                If currcode = currConstr Then dt_st.Clear()
             Case Else
                 e.Cancel = True
         End Select
@@ -296,7 +310,7 @@ Public Class frmConstr
         If e.KeyCode = Keys.Enter Then
             ' Wildcards on both sides give a substring match. With Option Compare Text set, an
             ' empty box matches every code.
-            dv.RowFilter = "code like '*" & txtSearchCode.Text & "*'"
+            dv.RowFilter = "code like '*" & txtSearchCode.Text.Replace("'", "''") & "*'"
         End If
     End Sub
 

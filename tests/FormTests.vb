@@ -45,7 +45,7 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub EditConstructionsShowsEditsAddsAndDeletesModels()
+    Public Sub EditConstructionsShowsEditsRenamesAddsAndDeletesModels()
         Ui.Run(Sub()
                    Dim f As frmNNB = Licensed.Main()
                    ClearDB()
@@ -53,22 +53,37 @@ Public Class FormTests
                    dt_constr.Rows.Add("M1", "B1", 2)
                    dt_constr.Rows.Add("M1", "M2", 1)
                    dt_constr.Rows.Add("M2", "B1", 5)
-                   dt_constrdesc.Rows.Add("M2", "Model two", "")
+                   dt_constr.Rows.Add("M3", "B1", 3)
+                   dt_constrdesc.Rows.Add("M2", "Model two", Nothing)
                    dt_constrdesc.Rows.Add("M1", "Model one", "")
                    Ui.Reply(Sub(form)
                                 Dim c As frmConstr = form
-                                Dim choose = Sub(row As Integer)
-                                                 c.dgConstr.CurrentCell = c.dgConstr(0, row)
-                                                 Ui.Raise(c.dgConstr, "OnCellClick", New DataGridViewCellEventArgs(0, row))
+                                Dim row = Function(code As String) Array.IndexOf(Column(c.dgConstr, 0), code)
+                                ' Mono's grid deletes on the Delete key without raising UserDeletingRow, so it
+                                ' is raised first, as the grid does on Windows.
+                                Dim delete = Sub(code As String)
+                                                 c.dgConstr.ClearSelection()
+                                                 c.dgConstr.Rows(row(code)).Selected = True
+                                                 Ui.Reply(Button(DialogResult.Yes))
+                                                 Ui.Raise(c.dgConstr, "OnUserDeletingRow", New DataGridViewRowCancelEventArgs(c.dgConstr.Rows(row(code))))
+                                                 Ui.Raise(c.dgConstr, "ProcessDeleteKey", Keys.Delete)
+                                                 Assert.Equal("Are you sure you want to delete this Model?", Shown.Last)
                                              End Sub
                                 ' The first model is shown, its lines described from stock or models.
                                 Assert.Equal({"B1|2|Bolt", "M2|1|Model two"}, Column(c.dgStock, 1, 2, 3))
                                 c.chkStLock.Checked = False
                                 Enter(c.dgStock, 2, 0, "7")
-                                choose(1)
+                                ' The arrow keys move to the next model's empty remark, with no click.
+                                c.dgConstr.CurrentCell = c.dgConstr(2, 1)
                                 Assert.Equal({"M1B17", "M1M21"}, dt_constr.Select("code='M1'", "stockcode").Select(Function(r) r(0) & r(1) & r(2)))
                                 ' Mono's grid does not redraw the lines after the table under it is refilled.
                                 Assert.Equal({"M2|B1|5|Bolt"}, Lines(c.dgStock.DataSource))
+                                c.dgConstr.CurrentCell = c.dgConstr(0, 0)
+
+                                c.txtSearchCode.Text = "'"
+                                Ui.Raise(c.txtSearchCode, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+                                Assert.Empty(Column(c.dgConstr, 0))
+                                c.mnuClearFilter.PerformClick()
 
                                 Ui.Reply(Sub(m As frmNewModel)
                                              m.txtCode.Text = "M3"
@@ -87,21 +102,19 @@ Public Class FormTests
                                 Assert.Equal(3, dt_constrdesc.Rows.Count)
 
                                 c.UnlockToolStripMenuItem.PerformClick()
-                                choose(1)
-                                c.dgConstr.ClearSelection()
-                                c.dgConstr.Rows(1).Selected = True
-                                ' Mono's grid deletes on the Delete key without raising UserDeletingRow, so it
-                                ' is raised first, as the grid does on Windows.
-                                Ui.Reply(Button(DialogResult.Yes))
-                                Ui.Raise(c.dgConstr, "OnUserDeletingRow", New DataGridViewRowCancelEventArgs(c.dgConstr.Rows(1)))
-                                Ui.Raise(c.dgConstr, "ProcessDeleteKey", Keys.Delete)
-                                Assert.Equal("Are you sure you want to delete this Model?", Shown.Last)
-                                Assert.Equal({"M1", "M3"}, Column(c.dgConstr, 0))
+                                Enter(c.dgConstr, 2, row("M2"), "A remark")
+                                Assert.Equal("A remark", dt_constrdesc.Select("code='M2'").Single()("remark"))
+                                c.dgConstr.CurrentCell = c.dgConstr(0, row("M1"))
+                                Enter(c.dgConstr, 0, row("M1"), "M0")
+                                ' A selected model that is not the one shown, then the one shown.
+                                delete("M2")
+                                c.dgConstr.CurrentCell = c.dgConstr(0, row("M3"))
+                                delete("M3")
+                                Assert.Equal({"M0"}, Column(c.dgConstr, 0))
                                 c.Close()
                             End Sub)
                    f.btnEditConstr.PerformClick()
-                   Assert.Empty(dt_constr.Select("code='M2'"))
-                   Assert.Equal(2, dt_constr.Select("code='M1'").Length)
+                   Assert.Equal({"M0|B1|7", "M0|M2|1"}, Lines(dt_constr).OrderBy(Function(l) l))
                End Sub)
     End Sub
 End Class

@@ -86,13 +86,13 @@ Public Class frmProj
             Select Case e.ColumnIndex
                 Case 0
                     ' look for Code in constr
-                    Dim ar() As DataRow = dt_constrdesc.Select("code='" & txt & "'")
+                    Dim ar() As DataRow = dt_constrdesc.Select("code='" & txt.Replace("'", "''") & "'")
                     If ar.Count > 0 Then
                         Debug.Print(ar(0).Item("desc"))
                         Grid1.Rows(ix).Cells(2).Value = ar(0).Item("desc")
                     Else
                         ' look for stock code
-                        ar = dt_stock.Select("code='" & txt & "'")
+                        ar = dt_stock.Select("code='" & txt.Replace("'", "''") & "'")
                         If ar.Count > 0 Then
                             Debug.Print(ar(0).Item("desc"))
                             Grid1.Rows(ix).Cells(2).Value = ar(0).Item("desc")
@@ -104,9 +104,10 @@ Public Class frmProj
 
             End Select
             ' An empty quantity moves focus to the quantity cell, so a newly entered code is
-            ' followed by its count.
+            ' followed by its count. The move waits until the grid has finished ending the edit:
+            ' setting CurrentCell while it moves to a clicked or tabbed-to cell is a reentrant call.
             If ((Grid1.Rows(ix).Cells(1).Value & "") = "") Then
-                Grid1.CurrentCell = Grid1.Rows(ix).Cells(1)
+                Me.BeginInvoke(Sub() Grid1.CurrentCell = Grid1.Rows(ix).Cells(1))
             End If
 
         Catch ex As Exception
@@ -149,7 +150,7 @@ Public Class frmProj
             Case 0
                 Debug.Print(e.KeyChar & ";" & Grid1.CurrentCell.RowIndex)
                 Celltext &= e.KeyChar
-                Dim dr() = dt_stock.Select("code like '" & Celltext & "*'", "code")
+                Dim dr() = dt_stock.Select("code like '" & Celltext.Replace("'", "''") & "*'", "code")
 
                 If dr.Count > 0 Then
                     Debug.Print(dr(0).Item("code"))
@@ -157,10 +158,10 @@ Public Class frmProj
                     Grid1.Item(3, Grid1.CurrentCell.RowIndex).Value = dr(0).Item("desc")
                     Grid1.Item(2, Grid1.CurrentCell.RowIndex).Value = 1
                 Else
-                    dr = dt_constr.Select("code like '" & Celltext & "*'", "code")
+                    dr = dt_constr.Select("code like '" & Celltext.Replace("'", "''") & "*'", "code")
                     If dr.Count > 0 Then
                         Grid1.Item(1, Grid1.CurrentCell.RowIndex).Value = dr(0).Item("code")
-                        dr = dt_constrdesc.Select("code = '" & dr(0).Item("code") & "'", "code")
+                        dr = dt_constrdesc.Select("code = '" & dr(0).Item("code").ToString.Replace("'", "''") & "'", "code")
                         Grid1.Item(3, Grid1.CurrentCell.RowIndex).Value = dr(0).Item("desc")
                         Grid1.Item(2, Grid1.CurrentCell.RowIndex).Value = 1
                     Else
@@ -231,7 +232,7 @@ Public Class frmProj
                 ItemElement = doc.CreateElement("item")
 
                 ElementText = doc.CreateElement("code")
-                ElementText.InnerText = r.Item("code")
+                ElementText.InnerText = r.Item("code").ToString
                 ItemElement.AppendChild(ElementText)
                 ElementText = doc.CreateElement("qty")
                 ElementText.InnerText = r.Item("qty").ToString
@@ -305,17 +306,18 @@ Public Class frmProj
                                 For Each cell As Xml.XmlNode In node.ChildNodes
                                     dr = dt_proj.Rows.Add()
                                     dr.Item("code") = cell.ChildNodes(0).InnerText
-                                    ' The qty text is converted to Single on assignment;
-                                    ' non-numeric text throws, and the remaining items are not
-                                    ' loaded.
-                                    dr.Item("qty") = cell.ChildNodes(1).InnerText
+                                    ' The qty text is converted to Single on assignment; an
+                                    ' empty qty, saved from a line with none, stays empty.
+                                    ' Other non-numeric text throws, and the remaining items are
+                                    ' not loaded.
+                                    If cell.ChildNodes(1).InnerText <> "" Then dr.Item("qty") = cell.ChildNodes(1).InnerText
 
                                     ' enter component description
-                                    Dim dr1() As DataRow = dt_stock.Select("code = '" & cell.ChildNodes(0).InnerText & "'", "code")
+                                    Dim dr1() As DataRow = dt_stock.Select("code = '" & cell.ChildNodes(0).InnerText.Replace("'", "''") & "'", "code")
                                     If dr1.Count > 0 Then
                                         dr.Item("desc") = dr1(0).Item("desc")
                                     Else
-                                        dr1 = dt_constrdesc.Select("code = '" & cell.ChildNodes(0).InnerText & "'", "code")
+                                        dr1 = dt_constrdesc.Select("code = '" & cell.ChildNodes(0).InnerText.Replace("'", "''") & "'", "code")
                                         If dr1.Count > 0 Then
                                             dr.Item("desc") = dr1(0).Item("desc")
                                         Else
@@ -427,16 +429,18 @@ Public Class frmProj
                     'StockCodes
                     For Each sc As String In (From dr9 In dt_stck.AsEnumerable() Select dr9!code).Distinct()
                         icount = 0
-                        res = dt_stck.Select("code='" & sc & "'", "code")
+                        res = dt_stck.Select("code='" & sc.Replace("'", "''") & "'", "code")
                         For Each tempdr In res
                             icount += tempdr.Item("qty")
                         Next
 
-                        res = dt_stock.Select("code='" & sc & "'")
+                        res = dt_stock.Select("code='" & sc.Replace("'", "''") & "'")
                         dt_cost.Rows.Add(sc, icount, res(0).Item("desc"), res(0).Item("units"))
+                        ' Str writes a number with a decimal point whatever the regional settings,
+                        ' as the SQL needs; here and below.
                         sql = "INSERT INTO StockCodes VALUES ('" &
-                            sc.ToString.Replace("'", "''") & "', " & icount & ", '" &
-                            res(0).Item("units").ToString.Replace("'", "''") & "', " & res(0).Item("price") & ",'" &
+                            sc.ToString.Replace("'", "''") & "', " & Str(icount) & ", '" &
+                            res(0).Item("units").ToString.Replace("'", "''") & "', " & Str(res(0).Item("price")) & ",'" &
                             res(0).Item("desc").ToString.Replace("'", "''") &
                             "');"
                         mycmd.CommandText = sql
@@ -458,7 +462,7 @@ Public Class frmProj
                 ' give 5.
                 For Each sc As String In (From dr9 In dt_proj.AsEnumerable() Select dr9!code).Distinct()
                     icount = 0
-                    res = dt_proj.Select("code='" & sc & "'", "code")
+                    res = dt_proj.Select("code='" & sc.Replace("'", "''") & "'", "code")
                     For Each tempdr In res
                         icount += tempdr.Item("qty")
                     Next
@@ -477,7 +481,7 @@ Public Class frmProj
                 sql = "INSERT INTO StockCodes (Code) VALUES ('');"
                 mycmd.CommandText = sql
                 mycmd.ExecuteNonQuery()
-                sql = "INSERT INTO StockCodes (Code,quantity) VALUES ('Total Cost'," & totalcost & ");"
+                sql = "INSERT INTO StockCodes (Code,quantity) VALUES ('Total Cost'," & Str(totalcost) & ");"
                 mycmd.CommandText = sql
                 mycmd.ExecuteNonQuery()
 
@@ -486,21 +490,21 @@ Public Class frmProj
                 Dim dr2() As DataRow
                 Dim desc As String
                 For Each dr1 As DataRow In res
-                    dr2 = dt_constrdesc.Select("code='" & dr1("code") & "'")
+                    dr2 = dt_constrdesc.Select("code='" & dr1("code").ToString.Replace("'", "''") & "'")
                     If dr2.Count > 0 Then
                         desc = dr2(0).Item("desc")
                     Else
-                        dr2 = dt_stock.Select("code='" & dr1("code") & "'")
+                        dr2 = dt_stock.Select("code='" & dr1("code").ToString.Replace("'", "''") & "'")
                         desc = dr2(0).Item("desc")
                     End If
-                    sql = "INSERT INTO Components VALUES ('" & dr1("code").ToString.Replace("'", "''") & "', " & dr1("count") & ",'" & desc.Replace("'", "''") & "');"
+                    sql = "INSERT INTO Components VALUES ('" & dr1("code").ToString.Replace("'", "''") & "', " & Str(dr1("count")) & ",'" & desc.Replace("'", "''") & "');"
                     mycmd.CommandText = sql
                     mycmd.ExecuteNonQuery()
                 Next
 
                 If dt_stck_invalid.Rows.Count > 0 Then
                     For Each dr1 As DataRow In dt_stck_invalid.Rows
-                        sql = "INSERT INTO [invalid codes] VALUES ('" & dr1("code").ToString.Replace("'", "''") & "', " & dr1("qty") & ");"
+                        sql = "INSERT INTO [invalid codes] VALUES ('" & dr1("code").ToString.Replace("'", "''") & "', " & Str(dr1("qty")) & ");"
                         mycmd.CommandText = sql
                         mycmd.ExecuteNonQuery()
                     Next
@@ -513,6 +517,8 @@ Public Class frmProj
             End If
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            ' The workbook is released when the export stops partway.
+            If mycmd.Connection IsNot Nothing Then mycmd.Connection.Close()
             MsgBox("Error in Export" & vbCrLf & ex.Message, vbInformation, "Export")
         End Try
     End Sub
@@ -556,7 +562,7 @@ Public Class frmProj
         Try
 
             'catch code in database
-            Dim dr1() As DataRow = dt_stock.Select("code = '" & projItem & "'", "code")
+            Dim dr1() As DataRow = dt_stock.Select("code = '" & projItem.Replace("'", "''") & "'", "code")
 
             If dr1.Count > 0 Then
                 'if found, then
@@ -564,7 +570,7 @@ Public Class frmProj
                 dr.Item("code") = projItem
                 dr.Item("qty") = projQty
             Else
-                dr1 = dt_constr.Select("code = '" & projItem & "'", "code")
+                dr1 = dt_constr.Select("code = '" & projItem.Replace("'", "''") & "'", "code")
                 If dr1.Count > 0 Then
 
                     For Each op As DataRow In dr1
@@ -679,11 +685,11 @@ Public Class frmProj
                         dr2 = dt_proj.Rows.Add
                         dr2.Item("code") = dr1.Item("component")
                         dr2.Item("qty") = dr1.Item("count")
-                        dr3 = dt_stock.Select("code = '" & dr2("code") & "'", "code")
+                        dr3 = dt_stock.Select("code = '" & dr2("code").ToString.Replace("'", "''") & "'", "code")
                         If dr3.Count > 0 Then
                             dr2.Item("desc") = dr3(0).Item("desc")
                         Else
-                            dr3 = dt_constrdesc.Select("code = '" & dr2("code") & "'", "code")
+                            dr3 = dt_constrdesc.Select("code = '" & dr2("code").ToString.Replace("'", "''") & "'", "code")
                             If dr3.Count > 0 Then
                                 dr2.Item("desc") = dr3(0).Item("desc")
                             Else

@@ -106,7 +106,7 @@ Public Class ExcelTests
         Dim project As String = TempFile("export.xml")
         IO.File.WriteAllText(project, "<nnb_project title=""P1"" saved="""" remark=""""><items>" &
             "<item><code>B1</code><qty>2</qty></item><item><code>M1</code><qty>3</qty></item>" &
-            "<item><code>ZZ</code><qty>1</qty></item><item><code>B1</code><qty>1</qty></item></items></nnb_project>")
+            "<item><code>ZZ</code><qty>0.5</qty></item><item><code>B1</code><qty>0.5</qty></item></items></nnb_project>")
         Dim first As String = TempFile("export1.xls"), second As String = TempFile("export2.xls")
         Ui.Run(Sub()
                    Dim f As frmNNB = Licensed.Main()
@@ -117,18 +117,27 @@ Public Class ExcelTests
                    dt_constr.Rows.Add("M1", "N1", 1)
                    dt_constrdesc.Rows.Add("M1", "Model one", "")
                    f.btnNewProj.PerformClick()
-                   Dim p As frmProj = Global.NutsnBolts.My.MyProject.Forms.frmProj
+                   Dim p As frmProj = Application.OpenForms.OfType(Of frmProj).Last
                    Ui.Reply(Button(DialogResult.OK), Pick(first), Button(DialogResult.OK), Pick(second), Button(DialogResult.OK))
                    p.OpenXML(project)
                    p.mnuExport.PerformClick()
-                   p.mnuExport.PerformClick()
+                   ' Again where a comma is the decimal separator.
+                   Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                   Try
+                       p.mnuExport.PerformClick()
+                   Finally
+                       Threading.Thread.CurrentThread.CurrentCulture = culture
+                   End Try
                    Assert.Equal("Saved to " & second, Shown.Last)
                    p.Close()
                End Sub)
         Assert.Equal({"Code|Quantity|Units|Unit price|Description", "Project: P1"}, Rows(first, "StockCodes").Take(2))
-        Assert.Equal({"", "B1|9|each|1.5|Bolt", "N1|3|box|0.25|Nut", "", "", "Total Cost|14.25"}, Rows(first, "StockCodes").Skip(3))
-        Assert.Equal({"Code|Quantity|Description", "B1|3|Bolt", "M1|3|Model one"}, Rows(first, "Components"))
-        Assert.Equal({"Code|Quantity", "ZZ|1"}, Rows(first, "Invalid Codes"))
+        Assert.Equal({"", "B1|8.5|each|1.5|Bolt", "N1|3|box|0.25|Nut", "", "", "Total Cost|13.5"}, Rows(first, "StockCodes").Skip(3))
+        Assert.Equal({"Code|Quantity|Description", "B1|2.5|Bolt", "M1|3|Model one"}, Rows(first, "Components"))
+        Assert.Equal({"Code|Quantity", "ZZ|0.5"}, Rows(first, "Invalid Codes"))
         Assert.Equal(Rows(first, "StockCodes").Skip(3), Rows(second, "StockCodes").Skip(3))
+        Assert.Equal(Rows(first, "Components"), Rows(second, "Components"))
+        Assert.Equal(Rows(first, "Invalid Codes"), Rows(second, "Invalid Codes"))
     End Sub
 End Class

@@ -76,14 +76,16 @@ Public Class frmNNB
   End Sub
 
   Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-    ' While m_DataDirty is set, the close stays cancelled even after the user answers Yes or No.
+    ' While m_DataDirty is set, the close is cancelled unless the user answers Yes or No.
     e.Cancel = Not DataSafe()
     If DataHasBeenChanged Then
       Select Case MsgBox("Do you want to save the database?", MsgBoxStyle.YesNoCancel, APP_NAME)
         Case MsgBoxResult.Yes
           SaveDB(txttitle.Text, False)
+          e.Cancel = False
         Case MsgBoxResult.No
           ' close
+          e.Cancel = False
         Case MsgBoxResult.Cancel
           e.Cancel = True
       End Select
@@ -203,7 +205,7 @@ Public Class frmNNB
     Try
       With OpenFileDialog1
         .Filter = "Excel file (*.xls,*.xlsx)|*.xls;*.xlsx"
-        .DefaultExt = 1
+        .FilterIndex = 1
         .FileName = ""
 
         Dim openf As DialogResult = .ShowDialog
@@ -272,10 +274,13 @@ Public Class frmNNB
                   ElseIf radSt3.Checked Then
                     '' do not load this record
                   Else
-                    Dim rw As DataRow = dt_stock.Rows.Add
+                    ' The row joins the table only when filled, so a code already there leaves no
+                    ' empty row behind.
+                    Dim rw As DataRow = dt_stock.NewRow
                     For s As Short = 0 To dt_stock.Columns.Count - 1
                       rw(s) = row_stk.Item(s)
                     Next
+                    dt_stock.Rows.Add(rw)
                     rows_loaded += 1
                     rw("desc") = rw("desc").trim
                   End If
@@ -384,17 +389,20 @@ Public Class frmNNB
         ds = New DataSet
         OleDbDataAdapter1.Fill(ds)
         dt = ds.Tables(0)
-        ' The descriptions sheet has no per-row catch, so one bad row aborts the rest of the
-        ' import through the outer catch.
         For i As Integer = 1 To dt.Rows.Count - 1
           row_con = dt.Rows(i)
           If isOK(row_con.Item(0)) Then
-            Dim rw As DataRow = dt_constrdesc.Rows.Add
+            Dim rw As DataRow = dt_constrdesc.NewRow
             ' Columns are copied by position as code, desc, remark. A repeated code breaks the
-            ' Unique rule on code.
+            ' Unique rule on code: that row is reported and left out, and the rest are read.
             For r = 0 To dt_constrdesc.Columns.Count - 1
               rw(r) = row_con.Item(r)
             Next
+            Try
+              dt_constrdesc.Rows.Add(rw)
+            Catch ex As Exception
+              MsgBox("Error processing row " & i.ToString, MsgBoxStyle.Critical, "Processing")
+            End Try
           End If
         Next
         Cursor = Cursors.Default
@@ -438,7 +446,7 @@ Public Class frmNNB
   Private Sub btnNewProj_Click(sender As Object, e As EventArgs) Handles btnNewProj.Click
     Dim Frm As frmProj = New frmProj
     Frm.Icon = Me.Icon
-    frmProj.Show()
+    Frm.Show()
 
   End Sub
 

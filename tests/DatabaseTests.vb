@@ -110,7 +110,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub ClosingWithChangesAsksToSaveAndCancelKeepsItOpen()
+    Public Sub ClosingWithChangesAsksToSaveAndOnlyCancelKeepsItOpen()
         Ui.Run(Sub()
                    Dim f As frmNNB = Licensed.Main()
                    f.DataHasBeenChanged = True
@@ -118,6 +118,12 @@ Public Class DatabaseTests
                    f.Close()
                    Assert.Equal({"Do you want to save the database?"}, Shown)
                    Assert.True(f.Visible)
+                   f.m_DataDirty = True
+                   Dim closing As New FormClosingEventArgs(CloseReason.UserClosing, False)
+                   Ui.Reply(Button(DialogResult.No))
+                   Ui.Raise(f, "OnFormClosing", closing)
+                   Assert.False(closing.Cancel)
+                   f.m_DataDirty = False
                    f.DataHasBeenChanged = False
                End Sub)
     End Sub

@@ -69,7 +69,7 @@ Public Class ExcelTests
     <Fact>
     Public Sub ImportConstructionReadsBothLayoutsAndDescriptions()
         Dim descriptions As KeyValuePair(Of String, Object()()) = Sheet("Construction Descriptions",
-            {"code", "desc", "remark"}, {"M1", "Model one", "r1"}, {"M2", "Model two", Nothing})
+            {"code", "desc", "remark"}, {"M1", "Model one", "r1"}, {"M1", "Repeated", Nothing}, {"M2", "Model two", Nothing})
         Dim four As String = Workbook("constr4.xls", Sheet("Construction Items",
             {"code", "stock code", "alternative", "qty"}, {"M1", "B1", Nothing, 2.0}, {"M1", Nothing, "N1", 3.0}), descriptions)
         Dim three As String = Workbook("constr3.xls", Sheet("Construction Items",
@@ -80,7 +80,7 @@ Public Class ExcelTests
                    f.chkCo.Checked = True
                    Ui.Reply(Pick(four), Button(DialogResult.OK))
                    f.btnImpConstr.PerformClick()
-                   Assert.Equal("2 contruction items loaded", Shown.Last)
+                   Assert.Equal({"Error processing row 2", "2 contruction items loaded"}, Shown.Skip(1))
                    Assert.Equal("M1|B1|2 M1|N1|3", Codes(dt_constr))
                    Assert.Equal("M1|Model one|r1 M2|Model two|", Codes(dt_constrdesc))
 

@@ -133,6 +133,7 @@ Module modNNB
                 frmNNB.m_MruList.Add(sFile)
             End If
         Catch ex As System.Exception
+            LoadProgress.Close()
             MsgBox("Error loading database" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Nuts 'n' Bolts")
         End Try
     End Sub
@@ -328,12 +329,13 @@ Module modNNB
         ' A new Random is seeded from the clock on every call, so calls made very close together
         ' can return the same string.
         Dim r As New Random
-        Dim alphabet() As Char = "abcdefghighlmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789".ToCharArray()
+        Dim alphabet() As Char = "abcdefghijklmnopqrstuvwxyzABCDEFGHIJKLMNOPQRSTUVWXYZ0123456789".ToCharArray()
         Dim sb As New StringBuilder()
         Do
             sb.Append(alphabet(r.Next(0, alphabet.Length)))
         Loop Until sb.Length = lenStr
         Debug.WriteLine(sb.Length)
+        If upper Then Return sb.ToString().ToUpper()
         Return sb.ToString()
     End Function
 

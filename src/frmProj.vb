@@ -131,7 +131,7 @@ Public Class frmProj
     ''' <summary>
     ''' Only the code column gets the custom autocomplete source.
     ''' </summary>
-    Private Sub DataGridView1_EditingControlShowing(sender As Object, e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles Grid1.EditingControlShowing
+    Private Sub Grid1_EditingControlShowing(sender As Object, e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles Grid1.EditingControlShowing
         ' Get the column being edited.
 
         If Grid1.CurrentCell.ColumnIndex = 0 And Not e.Control Is Nothing Then
@@ -427,7 +427,7 @@ Public Class frmProj
 
                 Try
                     'StockCodes
-                    For Each sc As String In (From dr9 In dt_stck.AsEnumerable() Select dr9!code).Distinct()
+                    For Each sc As String In (From row In dt_stck.AsEnumerable() Select row!code).Distinct()
                         icount = 0
                         res = dt_stck.Select("code='" & sc.Replace("'", "''") & "'", "code")
                         For Each tempdr In res
@@ -460,7 +460,7 @@ Public Class frmProj
 
                 ' Components are summed per distinct project code: rows of 1 and 4 for one code
                 ' give 5.
-                For Each sc As String In (From dr9 In dt_proj.AsEnumerable() Select dr9!code).Distinct()
+                For Each sc As String In (From row In dt_proj.AsEnumerable() Select row!code).Distinct()
                     icount = 0
                     res = dt_proj.Select("code='" & sc.Replace("'", "''") & "'", "code")
                     For Each tempdr In res
@@ -600,11 +600,11 @@ Public Class frmProj
         End If
     End Sub
 
-    Private Sub MenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpen.Click
+    Private Sub mnuOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpen.Click
         OpenXML()
     End Sub
 
-    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSave.Click
+    Private Sub mnuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSave.Click
         SavetoXML()
     End Sub
 
@@ -616,7 +616,7 @@ Public Class frmProj
         ExportProject()
     End Sub
 
-    Private Sub MenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImportProfile.Click
+    Private Sub mnuImportProfile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuImportProfile.Click
         ImportProfileFile()
     End Sub
 

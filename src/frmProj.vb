@@ -135,7 +135,6 @@ Public Class frmProj
         ' Get the column being edited.
 
         If Grid1.CurrentCell.ColumnIndex = 0 And Not e.Control Is Nothing Then
-            tb = New TextBox
             tb = CType(e.Control, TextBox)
             With tb
                 .AutoCompleteCustomSource = MySource
@@ -439,7 +438,7 @@ Public Class frmProj
                         ' Str writes a number with a decimal point whatever the regional settings,
                         ' as the SQL needs; here and below.
                         sql = "INSERT INTO StockCodes VALUES ('" &
-                            sc.ToString.Replace("'", "''") & "', " & Str(icount) & ", '" &
+                            sc.Replace("'", "''") & "', " & Str(icount) & ", '" &
                             res(0).Item("units").ToString.Replace("'", "''") & "', " & Str(res(0).Item("price")) & ",'" &
                             res(0).Item("desc").ToString.Replace("'", "''") &
                             "');"
@@ -638,7 +637,7 @@ Public Class frmProj
 
             'Import the text from the Pens n' Witches Xml file to a datatable.
             Dim ip As New ImportPnWProfile.ImportPnWProfile(filename)
-            Dim dt As New DataTable
+            Dim dt As DataTable
 
             'Import the Pens n Witches profile file into a datatable.
             'The profile file contains 3 tables.

@@ -152,9 +152,7 @@ Module modNNB
                 ' overwrites another and no dialog is shown.
                 Dim UniqueFn As String = Guid.NewGuid().ToString
                 UniqueFn = "NNB_backup_" & UniqueFn & ".xml"
-                Dim filepath As String
-                filepath = System.IO.Path.GetTempPath() & UniqueFn
-                sFile = filepath
+                sFile = System.IO.Path.GetTempPath() & UniqueFn
             Else
                 With frmNNB.SaveFileDialog1
                     .Filter = "XML file (*.xml)|*.xml"
